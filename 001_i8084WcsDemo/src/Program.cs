@@ -96,7 +96,7 @@ namespace XPAC_IO
 
         [DllImport("pac_i8084W.dll",
                      EntryPoint = "pac_i8084W_ReadLowPassFilterStatus")]
-        public static extern int ReadLowPassFilterStatus(int slot, int channel, UInt32 status);
+        public static extern int ReadLowPassFilterStatus(int slot, int channel, ref UInt32 status);
 
         [DllImport("pac_i8084W.dll",
                      EntryPoint = "pac_i8084W_SetLowPassFilterStatus")]
