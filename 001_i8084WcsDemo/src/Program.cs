@@ -134,9 +134,11 @@ namespace XPAC_IO
             Byte[] date = new Byte[64];
             LANNOTRA_i8084W._GetLibDate(date);
             Encoding decoder = Encoding.ASCII;
-            int chs = decoder.GetCharCount(date, 0, date.Length);
+            int length = Array.IndexOf(date, (Byte)0);
+            if (length < 0) length = date.Length;
+            int chs = decoder.GetCharCount(date, 0, length);
             char[] temp = new char[chs];
-            decoder.GetChars(date, 0, date.Length, temp, 0);
+            decoder.GetChars(date, 0, length, temp, 0);
             return new string(temp);
         }
 

@@ -119,8 +119,7 @@ namespace i8084WcsDemo.Tests
             Assert.Equal("102", i8084W.GetFirmwareVersion(SLOT));
             Assert.Equal("10000", i8084W.GetLibraryVersion());
             string date = i8084W.GetLibraryDate();
-            Assert.Equal(64, date.Length);
-            Assert.Matches(new Regex(@"^[A-Z][a-z]{2} [ \d]\d \d{4}\0+$"), date);
+            Assert.Matches(new Regex(@"^[A-Z][a-z]{2} [ \d]\d \d{4}$"), date);
         }
 
         [Fact]

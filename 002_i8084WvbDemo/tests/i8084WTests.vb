@@ -107,8 +107,7 @@ Public Class i8084WTests
 		Assert.Equal("102", i8084W.GetFirmwareVersion(SLOT))
 		Assert.Equal("10000", i8084W.GetLibraryVersion())
 		Dim libDate As String = i8084W.GetLibraryDate()
-		Assert.Equal(64, libDate.Length)
-		Assert.Matches(New Regex("^[A-Z][a-z]{2} [ \d]\d \d{4}\0+$"), libDate)
+		Assert.Matches(New Regex("^[A-Z][a-z]{2} [ \d]\d \d{4}$"), libDate)
 	End Sub
 
 	<Fact>

@@ -154,10 +154,11 @@ Namespace XPAC_IO
       LANNOTRA_i8084W._GetLibDate(date0)
 
       Dim Encode As Encoding = Encoding.ASCII
-      ' The whole buffer is decoded, so the string is always 64 characters, including any bytes
-      ' after the text.
-      Dim Val0 As Char() = New Char(Encode.GetCharCount(date0, 0, date0.Length) - 1) {}
-      Encode.GetChars(date0, 0, date0.Length, Val0, 0)
+      ' Only the text before the first NUL is decoded, so no padding follows the date.
+      Dim length As Integer = Array.IndexOf(date0, CByte(0))
+      If length < 0 Then length = date0.Length
+      Dim Val0 As Char() = New Char(Encode.GetCharCount(date0, 0, length) - 1) {}
+      Encode.GetChars(date0, 0, length, Val0, 0)
       Return New String(Val0)
     End Function
 
