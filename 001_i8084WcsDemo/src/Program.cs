@@ -121,18 +121,18 @@ namespace XPAC_IO
         public static string GetFirmwareVersion(int slot)
         {
             short value = 0;
-            LANNOTRA_i8084W._GetFirmwareVersion(slot, ref value);
+            NativeMethods._GetFirmwareVersion(slot, ref value);
             return value.ToString("X");
         }
         public static string GetLibraryVersion()
         {
-            return LANNOTRA_i8084W._GetLibVersion().ToString("X");
+            return NativeMethods._GetLibVersion().ToString("X");
         }
 
         public static string GetLibraryDate()
         {
             Byte[] date = new Byte[64];
-            LANNOTRA_i8084W._GetLibDate(date);
+            NativeMethods._GetLibDate(date);
             Encoding decoder = Encoding.ASCII;
             int length = Array.IndexOf(date, (Byte)0);
             if (length < 0) length = date.Length;
@@ -142,7 +142,7 @@ namespace XPAC_IO
             return new string(temp);
         }
 
-        private class LANNOTRA_i8084W
+        private class NativeMethods
         {
             [DllImport("pac_i8084W.dll",
                 EntryPoint = "pac_i8084W_GetFirmwareVersion")]

@@ -120,7 +120,7 @@ Namespace XPAC_IO
     ''' The raw version entry points are kept private; the shared wrappers below turn their results
     ''' into strings.
     ''' </summary>
-    Private Class LANNOTRA_i8084W
+    Private Class NativeMethods
       <DllImport("pac_i8084W.dll", EntryPoint:="pac_i8084W_GetFirmwareVersion")> _
       Public Shared Function _GetFirmwareVersion(slot As Integer, ByRef firmwareVersion As System.Int16) As System.Int16
       End Function
@@ -141,17 +141,17 @@ Namespace XPAC_IO
     ''' </summary>
     Public Shared Function GetFirmwareVersion(slot As Integer) As String
       Dim version As System.Int16 = 0
-      LANNOTRA_i8084W._GetFirmwareVersion(slot, version)
+      NativeMethods._GetFirmwareVersion(slot, version)
       Return version.ToString("X")
     End Function
     Public Shared Function GetLibraryVersion() As String
       ' Hex without padding, so 0x10203 gives "10203".
-      Return LANNOTRA_i8084W._GetLibVersion().ToString("X")
+      Return NativeMethods._GetLibVersion().ToString("X")
     End Function
     Public Shared Function GetLibraryDate() As String
       ' The driver receives only a pointer to this array, so it may write at most 64 bytes.
       Dim date0 As Byte() = New Byte(63) {}
-      LANNOTRA_i8084W._GetLibDate(date0)
+      NativeMethods._GetLibDate(date0)
 
       Dim Encode As Encoding = Encoding.ASCII
       ' Only the text before the first NUL is decoded, so no padding follows the date.
