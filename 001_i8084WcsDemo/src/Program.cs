@@ -136,10 +136,9 @@ namespace XPAC_IO
             Encoding decoder = Encoding.ASCII;
             int length = Array.IndexOf(date, (Byte)0);
             if (length < 0) length = date.Length;
-            int chs = decoder.GetCharCount(date, 0, length);
-            char[] temp = new char[chs];
-            decoder.GetChars(date, 0, length, temp, 0);
-            return new string(temp);
+            char[] chars = new char[decoder.GetCharCount(date, 0, length)];
+            decoder.GetChars(date, 0, length, chars, 0);
+            return new string(chars);
         }
 
         private class NativeMethods

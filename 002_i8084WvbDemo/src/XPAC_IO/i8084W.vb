@@ -157,9 +157,9 @@ Namespace XPAC_IO
       ' Only the text before the first NUL is decoded, so no padding follows the date.
       Dim length As Integer = Array.IndexOf(date0, CByte(0))
       If length < 0 Then length = date0.Length
-      Dim Val0 As Char() = New Char(Encode.GetCharCount(date0, 0, length) - 1) {}
-      Encode.GetChars(date0, 0, length, Val0, 0)
-      Return New String(Val0)
+      Dim chars As Char() = New Char(Encode.GetCharCount(date0, 0, length) - 1) {}
+      Encode.GetChars(date0, 0, length, chars, 0)
+      Return New String(chars)
     End Function
 
 #End Region
